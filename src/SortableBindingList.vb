@@ -49,11 +49,15 @@ Public Class PropertyComparer(Of T)
 
         Dim result As Integer
 
-        ' The x value picks the path. It must not be Nothing, since the other branches call its
-        ' Equals and ToString.
+        ' The x value picks the path. Nothing sorts before any value, as CompareTo puts a value
+        ' after Nothing.
         If TypeOf xvalue Is IComparable Then
 
             result = CType(xvalue, IComparable).CompareTo(yvalue)
+
+        ElseIf xvalue Is Nothing OrElse yvalue Is Nothing Then
+
+            result = If(xvalue Is Nothing, If(yvalue Is Nothing, 0, -1), 1)
 
         ElseIf xvalue.Equals(yvalue) Then
 

@@ -49,6 +49,10 @@ Public Class ProgramTests
             grid.Sort(column, ListSortDirection.Descending)
             Assert.Equal("a/e b/d c/c d/b e/a", Rows(grid))
             Assert.Equal(SortOrder.Descending, column.HeaderCell.SortGlyphDirection)
+
+            CType(grid.Rows(2).DataBoundItem, TestData).string2 = Nothing
+            grid.Sort(column, ListSortDirection.Ascending)
+            Assert.Equal("c/ e/a d/b b/d a/e", Rows(grid))
         End Using
     End Sub
 End Class

@@ -58,5 +58,6 @@ Public Class SortableBindingListTests
         CType(list, IBindingList).ApplySort(prop, ListSortDirection.Ascending)
         Assert.Equal("ten", list(0).Name)
         Assert.Equal(0, New PropertyComparer(Of Item)(prop, ListSortDirection.Ascending).Compare(list(1), list(2)))
+        Assert.True(New PropertyComparer(Of Item)(prop, ListSortDirection.Ascending).Compare(list(0), New Item) > 0)
     End Sub
 End Class
