@@ -24,7 +24,7 @@ Public Class PropertyComparer(Of T)
         ' return the result of the comparison.
 
         If _direction = ListSortDirection.Ascending Then
-            Return CompareAscendending(xvalue, yvalue)
+            Return CompareAscending(xvalue, yvalue)
         Else
             Return CompareDescending(xvalue, yvalue)
         End If
@@ -45,7 +45,7 @@ Public Class PropertyComparer(Of T)
     ' and then use this mechanism on the object to perform the comparison.
     ' Alternatively it compares the string representation of the objects.
 
-    Private Function CompareAscendending(ByVal xvalue As Object, ByVal yvalue As Object) As Integer
+    Private Function CompareAscending(ByVal xvalue As Object, ByVal yvalue As Object) As Integer
 
         Dim result As Integer
 
@@ -77,7 +77,7 @@ Public Class PropertyComparer(Of T)
         ' return the correct result when we are sorting in a 
         ' descending direction.
 
-        Return CompareAscendending(xvalue, yvalue) * -1
+        Return CompareAscending(xvalue, yvalue) * -1
 
     End Function
     ''' <summary>
