@@ -16,17 +16,17 @@ Public Class TestForm1
         lst.Add(New TestData("c", "c"))
         lst.Add(New TestData("d", "b"))
         lst.Add(New TestData("e", "a"))
-        Dim grid As New SortableBindingList(Of TestData)
+        Dim sortableList As New SortableBindingList(Of TestData)
 
 
         For Each data As TestData In lst
-            grid.Add(data)
+            sortableList.Add(data)
         Next
 
 
         Dim bindingsource As New BindingSource
 
-        bindingsource.DataSource = grid
+        bindingsource.DataSource = sortableList
         DataGridView1.DataSource = bindingsource
 
     End Sub
